@@ -18,7 +18,7 @@ Module Common
     ''' </summary>
     Public Function OpenCom(Optional ByVal debug As String = "") As Boolean
         '调试可能因为现场干扰造成串口不正常，这里加入查错程序
-        SmartGen.Common.debugPrint("OpenCom() " & debug & "@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@", False)
+        debugPrint("OpenCom() " & debug & "@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@", False)
         On Error GoTo OpenComError
 
 
@@ -256,9 +256,9 @@ ComError:
         Com_Hold = False
     End Function
     Public Function ReadWriteData(ByVal Addr As Byte, ByVal FunNum As Byte, ByVal StartAddr As UInt16, ByVal DataLeng As UInt16, Optional ByVal ByteNum As UInt16 = 0) As Boolean
-        SmartGen.Common.debugPrint("#############880 波特率" & COM.BaudRate, False)
+        debugPrint("#############880 波特率" & COM.BaudRate, False)
         Dim strr As String = Format(Now(), "yyyy-MM-dd HH:mm:ss.fff").ToString() & "ReadWriteData功能码" & FunNum & "停止位" & COM.StopBits & "起始地址" & vbTab & CType(StartAddr, String) & "长度" & CType(DataLeng, String)
-        SmartGen.Common.debugPrint(strr, False)
+        debugPrint(strr, False)
         Dim DataB() As Byte
         Dim n, DataN, DataNum, Max_Reg_Num, ChangeLeng As UInt16
         Dim validNum As Byte = 3
@@ -684,9 +684,20 @@ ComError:
     End Function
 
     '2009.9.14 读取遥信组态
+    ''' <summary>
+    ''' Reads the header (count, index) at EventAddr, then each 18-word record into EventLog, at
+    ''' most as many as EventCount words hold.
+    ''' </summary>
     Public Function ReadEventlog() As Boolean
         ReadEventlog = False
-
+        If Not ReadWriteData(ModAddr, 3, EventAddr, 2) Then Exit Function
+        Dim Count As Integer = Min(InData(0), (EventCount - 2) \ 18)
+        Array.Clear(EventLog, 0, EventLog.Length)
+        For n As Integer = 0 To Count - 1
+            If Not ReadWriteData(ModAddr, 3, EventAddr + 2 + n * 18, 18) Then Exit Function
+            ReadEvent(n)
+        Next
+        ReadEventlog = True
     End Function
     ''' <summary>
     ''' Date and time fields are BCD, shown through Hex so byte &amp;H15 prints as "15", and "20" is

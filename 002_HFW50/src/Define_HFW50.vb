@@ -2,16 +2,9 @@ Imports NorleNix.Common
 
 Module Define_HFW50
     Public RealTimeByteData(1) As UShort
-    Public RealTimeData(15) As UShort
 
-    ''' <summary>
-    ''' Same value as the 密码 default in SetInitvalue.
-    ''' </summary>
-    Public ContrPassword As UShort = 318
     Public InPWAlert As New InPW()
 
-    Public JZSJData(0) As UShort
-    Public JZDataBuf(0) As Long ' 校准数据缓冲区
     Public JZCSData(0) As UShort '校准数据的个数
 
     '曲线定义结构体
@@ -20,13 +13,6 @@ Module Define_HFW50
     End Structure
     Public Curve_CommBox As ComboBox   '曲线所在组合框
     Public Curve_Mpa As Boolean  ' 显示压力单位为MPa
-    ''' <summary>
-    ''' Shared read buffer that each ReadWriteData call refills, so callers must copy out what they
-    ''' need before the next read.
-    ''' </summary>
-    Public InData() As UShort
-
-    Public Tmr_Rxd_Flag As Boolean '定时器接收数据标志
     Public ReadModdataCount As Integer
     Public BigConfig_1000 As BigConfig
     Public BigConfig_2000 As BigConfig
@@ -63,11 +49,6 @@ Module Define_HFW50
 
     Public CurveDefine As _CurveDefine
 
-    ''' <summary>
-    ''' &amp;H2710 is 10000, the same address as Mod_Event.EventAddr.
-    ''' </summary>
-    Public Const EventAddr As UInt32 = &H2710
-    Public Const EventCount As UShort = 398
 
     ''' <summary>
     ''' Inside Mod_Event, references to EventRecord resolve to that module's own member and

@@ -19,11 +19,11 @@ Public Class HFW50
         ' Node keys stay the same in every language because TreeViewEvents matches on Name, not
         ' Text.
         Select Case Language
-            Case _Language.CH
+            Case _Language.SimpChinese
                 TV.Nodes.Add("模块配置", "模块配置")
                 TV.Nodes.Add("模块监控", "模块监控")
                 TV.Nodes.Add("模块校准", "模块校准")
-            Case _Language.TW
+            Case _Language.TradChinese
                 TV.Nodes.Add("模块配置", "模塊配置")
                 TV.Nodes.Add("模块监控", "模塊監控")
                 TV.Nodes.Add("模块校准", "模块校准")
@@ -62,8 +62,6 @@ Public Class HFW50
         Else
             fr.Text = e.Node.Text
             fr.AutoScroll = True
-            fr.AutoSize = True
-            fr.AutoSizeMode = Windows.Forms.AutoSizeMode.GrowAndShrink
 
             fr.MdiParent = Frm_MDI
             fr.ControlBox = False

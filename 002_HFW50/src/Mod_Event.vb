@@ -119,7 +119,7 @@ Module Mod_Event
         Dim FanWei As Short = 13 '_eventRecord 除去事件公布
 
         ' 读取日志
-        If Not ReadWriteData(ModAddr, 3, EventAddr, 2, 0, -1, 100) Then
+        If Not ReadWriteData(ModAddr, 3, EventAddr, 2, 0) Then
             Return False
         End If
 
@@ -136,7 +136,7 @@ Module Mod_Event
         ReDim EventRecord(EventTotoalCount - 1)
 
         ' Reads all records in one call, e.g. 10 events gives 130 words from address 10002.
-        If Not ReadWriteData(ModAddr, 3, EventAddr + 2, EventTotoalCount * FanWei, 0, 10, 45 * 2) Then
+        If Not ReadWriteData(ModAddr, 3, EventAddr + 2, EventTotoalCount * FanWei, 0) Then
             Return False
         End If
 
@@ -211,12 +211,12 @@ Module Mod_Event
     Public Function ClearEvent() As Boolean
 
         '清空事件1-16
-        If Not ReadWriteData(0, 6, EventAddr, 0, 0, -1, 100) Then
+        If Not ReadWriteData(0, 6, EventAddr, 0, 0) Then
             Return False
         End If
 
         '清空事件16-32
-        If Not ReadWriteData(0, 6, EventAddr + 1, 0, 0, -1, 100) Then
+        If Not ReadWriteData(0, 6, EventAddr + 1, 0, 0) Then
             Return False
         End If
 

@@ -47,35 +47,35 @@ Module WorkMain_HFW50
                     End If
                     ''''''''常规查询
                 Case 2
-                    If Common_HFW50.ReadWriteData(ModAddr, 1,
-                           Mod_Enum_HFW50.Addr_JianKong, 32, 0, -1, 100) = False Then
+                    If ReadWriteData(ModAddr, 1,
+                           Mod_Enum_HFW50.Addr_JianKong, 32, 0) = False Then
                         WorkNum = 0
                         Exit Sub
                     End If
                     ' Each result is copied out of InData straight after its read, before any
                     ' other ReadWriteData call.
-                    InData.CopyTo(RealTimeByteData, 0)
+                    Array.Copy(InData, RealTimeByteData, RealTimeByteData.Length)
                     If ComCmd.RMonitorConfig Then
-                        If Common_HFW50.ReadWriteData(ModAddr, 3,
-                           Mod_Enum_HFW50.Addr_Monitor, 16, 0, -1, 100) = False Then
+                        If ReadWriteData(ModAddr, 3,
+                           Mod_Enum_HFW50.Addr_Monitor, 16, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
-                        InData.CopyTo(RealTimeData, 0)
+                        Array.Copy(InData, RealTimeData, RealTimeData.Length)
                         ReadMonitorConfig()
                     End If
                     If ComCmd.ReadJZData Then
                         ''基准数据处理
-                        If Common_HFW50.ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Monitor, 16, 0, -1, 100) = False Then
+                        If ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Monitor, 16, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
-                        InData.CopyTo(RealTimeData, 0)
-                        If Common_HFW50.ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Adjust_9000, 1, 0, -1, 100) = False Then
+                        Array.Copy(InData, RealTimeData, RealTimeData.Length)
+                        If ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Adjust_9000, 1, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
-                        InData.CopyTo(JZSJData, 0)
+                        Array.Copy(InData, JZSJData, JZSJData.Length)
                     End If
                     ''''上载配置数据
                 Case 3
@@ -151,17 +151,17 @@ Module WorkMain_HFW50
                         ' RemoteControl is 1-based. For example, command 3 addresses Addr_Fun_05 +
                         ' 2. Flag 0 writes 0 to the coil, -1 writes RemoteContorlValue as a
                         ' register, and any other value writes &HFF00.
-                        If Common_HFW50.ReadWriteData(ModAddr, 5, Mod_Enum_HFW50.Addr_Fun_05 + ComCmd.RemoteControl - 1, 0, 0, -1, 100) = False Then
+                        If ReadWriteData(ModAddr, 5, Mod_Enum_HFW50.Addr_Fun_05 + ComCmd.RemoteControl - 1, 0, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
                     ElseIf RemoteContorlFlag = -1 Then
-                        If (Common_HFW50.ReadWriteData(ModAddr, 6, ComCmd.RemoteControl - 1, RemoteContorlValue, 0, -1, 100)) = False Then
+                        If (ReadWriteData(ModAddr, 6, ComCmd.RemoteControl - 1, RemoteContorlValue, 0)) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
                     Else
-                        If Common_HFW50.ReadWriteData(ModAddr, 5, Mod_Enum_HFW50.Addr_Fun_05 + ComCmd.RemoteControl - 1, &HFF00, 0, -1, 100) = False Then
+                        If ReadWriteData(ModAddr, 5, Mod_Enum_HFW50.Addr_Fun_05 + ComCmd.RemoteControl - 1, &HFF00, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
@@ -179,7 +179,7 @@ Module WorkMain_HFW50
                     End If
                     ' WriteJZData holds the target register address, and 0 means nothing is
                     ' pending, so register 0 can never be written here.
-                    If Common_HFW50.ReadWriteData(ModAddr, 6, ComCmd.WriteJZData, JZDataBuf(0), 0, -1, 100) = False Then
+                    If ReadWriteData(ModAddr, 6, ComCmd.WriteJZData, JZDataBuf(0), 0) = False Then
                         WorkNum = 0
                         Exit Sub
                     End If
@@ -256,7 +256,7 @@ Module WorkMain_HFW50
 
 
     Public Function ReadModulePassword() As ReadPWResult
-        If (Common_HFW50.ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Config_1000 + 1, 1, 0, -1, 100)) = False Then
+        If (ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Config_1000 + 1, 1, 0)) = False Then
             Return ReadPWResult.通讯失败
         End If
         ' The module's current password is stored before the dialog opens. Any dialog result other

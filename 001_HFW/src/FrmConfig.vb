@@ -1,0 +1,58 @@
+''' <summary>
+''' Config screen of the built-in models: one row per named IndataConfig word. MainF toggles
+''' Enabled after a read (ReadWriteFlag True: show IndataConfig) and before a write (False: store
+''' the edits into IndataConfig).
+''' </summary>
+Public Class FrmConfig
+
+    Private Sub FrmConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        LoadNames()
+        Dim count As Integer = IIf(InitValue(0) = "BQ3H", IndataConfig.Length, Config_Count)
+        For i As Integer = 0 To count - 1
+            If GetName(i) <> "" Then DataGridView1.Rows(DataGridView1.Rows.Add(GetName(i), IndataConfig(i))).Tag = i
+        Next
+        Linguister()
+    End Sub
+
+    Private Sub FrmConfig_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.EnabledChanged
+        Linguister()
+        If ReadWriteFlag Then
+            For Each row As DataGridViewRow In DataGridView1.Rows
+                row.Cells(1).Value = IndataConfig(row.Tag)
+            Next
+        Else
+            DataGridView1.EndEdit()
+            For Each row As DataGridViewRow In DataGridView1.Rows
+                ' A cell without a number keeps the word as it was.
+                If IsNumeric(row.Cells(1).Value) Then IndataConfig(row.Tag) = row.Cells(1).Value
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono shows a close button on a maximized MDI child even without a control box; the
+    ''' cycles need this screen for as long as the main window is open.
+    ''' </summary>
+    Private Sub FrmConfig_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
+    End Sub
+
+    Private Sub LoadNames()
+        If InitValue(0) = "BQ3H" Then
+            Fun_Name_init()
+        Else
+            Fun_Name_init520()
+        End If
+    End Sub
+
+    Private Sub Linguister()
+        LoadNames()
+        Dim cn As Boolean = InitValue(1) = 0
+        Text = IIf(cn, "模块配置", "Module Config")
+        Column1.HeaderText = IIf(cn, "名称", "Name")
+        Column2.HeaderText = IIf(cn, "数值", "Value")
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            row.Cells(0).Value = GetName(row.Tag)
+        Next
+    End Sub
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Ex_factory
+    Inherits Form
+End Class
