@@ -15,9 +15,9 @@ if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:77
     sleep 1
 fi
+bash stubs/printer.sh >/dev/null 2>&1 || echo "no printer: the print preview will say so"
 case "${1:-}" in
 start)
-    bash stubs/printer.sh >/dev/null 2>&1 || echo "no printer: the print preview will say so"
     bash stubs/serve.sh "${2:-stubs/Device/hfw50-12v.txt}" bin > bin/device.log & pids="$pids $!"
     sleep 2
     cd bin && mono HFW.exe ;;

@@ -76,4 +76,69 @@ Public Class HFW50Tests
         Stand.Cycle(Main, Function() ComCmd.WriteJZData = 0)
         Assert.Single(Stand.Served("write register 9000 value 1100"))
     End Sub
+
+    <Fact>
+    Public Sub SavedFileOpensAgain()
+        Dim file As String = IO.Path.GetTempFileName() & ".hgm"
+        Dim screen As Frm_Delay = fr
+        screen.EditConfig_1.CValue = 55
+        Dim controller As New HFW50.HFW50("HFW50-12V")
+        Assert.True(controller.SaveFile(file))
+        Assert.Equal("HFW50-12V", HFW.Common.LoadConfigsName(file))
+        screen.EditConfig_1.CValue = 60
+        Assert.True(controller.LoadFile(file))
+        Assert.Equal(55L, screen.EditConfig_1.CValue)
+    End Sub
+
+    <Fact>
+    Public Sub SaveFileWritesOnlyHgm()
+        Dim file As String = IO.Path.GetTempFileName() & ".txt"
+        Assert.False(New HFW50.HFW50("HFW50-12V").SaveFile(file))
+        Assert.False(IO.File.Exists(file))
+    End Sub
+
+    <Fact>
+    Public Sub LoadFileRefusesAValueOutOfRange()
+        Dim file As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<Controller><Info><IFWriteContrPassword>0</IFWriteContrPassword></Info>" &
+                             "<Config><Config_1000><N0001 Value=""1"" /><N0002 Value=""70000"" /></Config_1000></Config></Controller>")
+        Assert.False(New HFW50.HFW50("HFW50-12V").LoadFile(file))
+        Assert.Equal(1US, BigConfig_1000.ConfigList(0).IndataValue)
+    End Sub
+
+    <Fact>
+    Public Sub ResetTemperatureStaysFiveBelowCutOff()
+        Dim screen As Frm_Delay = fr
+        screen.EditConfig_1.CValue = 45
+        screen.EditConfig_2.CValue = 44
+        Assert.Equal(40L, screen.EditConfig_2.CValue)
+        screen.EditConfig_1.CValue = 20
+        Assert.Equal(45L, screen.EditConfig_1.CValue)
+    End Sub
+
+    <Fact>
+    Public Sub PasswordWordIsWrittenOnlyWhenAsked()
+        BigConfig_1000.ReadModValue()
+        For Each c As Config In BigConfig_1000.ConfigList
+            c.IndataValue = c.ModValue
+        Next
+        BigConfig_1000.ConfigList(Config_1000.密码).IndataValue = 1234
+        IFWriteContrPassword = False
+        Assert.True(BigConfig_1000.WriteConfig(50, 20))
+        Assert.Empty(Stand.Served("write register"))
+        IFWriteContrPassword = True
+        Assert.True(BigConfig_1000.WriteConfig(50, 20))
+        Assert.Equal({"COM1 fun 6 write register 1001 value 1234"}, Stand.Served("write register"))
+    End Sub
+
+    <Fact>
+    Public Sub LanguageIsSwitchedAndKeptForTheNextStart()
+        Main.MnuEnglish.PerformClick()
+        Assert.Equal("Module", Main.TreeView1.Nodes(0).Text)
+        Assert.Equal("BreakTemp", CType(fr, Frm_Delay).EditConfig_1.CName)
+        Main.Close()
+        HFW.My.MySettings.Default.Reload()
+        HFW.Common.ReadInitValue()
+        Assert.Equal("1", InitValue(1))
+    End Sub
 End Class
