@@ -53,4 +53,42 @@ Public Class CommonTests
         Stand.Answering(Sub() HFW.MainF.WriteConfig())
         Assert.Equal({"COM1 fun 6 write register 1101 value 230"}, Stand.Served("write register"))
     End Sub
+
+    <Fact>
+    Public Sub AReplyWithABadCrcIsAskedForAgain()
+        ' The test answers on a pty pair of its own: first with a bad CRC, then right.
+        Dim reply() As Byte = {1, 3, 2, 0, 42, 0, 0}
+        CRCH = &HFF
+        CRCL = &HFF
+        For i As Integer = 0 To 4
+            HFW.Common.Calc_CRC(reply(i))
+        Next
+        reply(5) = CRCL
+        reply(6) = CRCH
+        Dim bad() As Byte = CType(reply.Clone(), Byte())
+        bad(6) = bad(6) Xor &HFF
+        Dim socat As Process = Process.Start("socat", "pty,raw,echo=0,link=COM9 pty,raw,echo=0,link=COM9.dev")
+        Threading.Thread.Sleep(500)
+        Dim requests As Integer = 0
+        Using dev As New IO.Ports.SerialPort("COM9.dev")
+            dev.Open()
+            Dim answer As New Threading.Thread(Sub()
+                                                   For Each r As Byte() In {bad, reply}
+                                                       Dim request(7) As Byte, got As Integer = 0
+                                                       Do While got < 8
+                                                           got += dev.Read(request, got, 8 - got)
+                                                       Loop
+                                                       requests += 1
+                                                       dev.Write(r, 0, 7)
+                                                   Next
+                                               End Sub)
+            answer.Start()
+            InitValue(2) = "COM9"
+            HFW.Common.OpenCom()
+            Assert.True(HFW.Common.ReadWriteData(1, 3, 0, 1))
+            Assert.Equal(42US, InData(0))
+            Assert.Equal(2, requests)
+        End Using
+        socat.Kill()
+    End Sub
 End Class
