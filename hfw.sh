@@ -24,7 +24,13 @@ start)
 test)
     dotnet build tests/HFW.Tests.vbproj -nologo -v q
     cp -n "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* tests/bin/
-    cd tests/bin && mono xunit.console.exe HFW.Tests.dll -parallel none -noshadow ;;
+    cd tests/bin
+    set +e
+    mono xunit.console.exe HFW.Tests.dll -parallel none -noshadow | tee tests.log
+    rc=${PIPESTATUS[0]}
+    sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\).*/\1 \2 \3/p' tests.log |
+        awk '{ print $1 - $2 - $3 " passed, " $2 + $3 " failed" }'
+    exit $rc ;;
 *)
     echo "usage: bash hfw.sh start [DATAFILE] | test" >&2; exit 2 ;;
 esac
