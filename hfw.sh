@@ -28,6 +28,7 @@ test)
     set +e
     mono xunit.console.exe HFW.Tests.dll -parallel none -noshadow | tee tests.log
     rc=${PIPESTATUS[0]}
+    pkill -TERM -f "$HFW_ROOT/stubs/serve.sh" || true   # the stand-in the last test started
     sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\).*/\1 \2 \3/p' tests.log |
         awk '{ print $1 - $2 - $3 " passed, " $2 + $3 " failed" }'
     exit $rc ;;
