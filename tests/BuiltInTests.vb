@@ -33,15 +33,17 @@ Public Class BuiltInTests
 
     <Fact>
     Public Sub Technician1WritesConfigButNotCalibration()
-        JZDataBuf(0) = 1111
-        ComCmd.WriteJZData = (1 << 16) Or 305
-        Stand.Cycle(Main, Function() ComCmd.WriteJZData = 0, "1001")
-        Assert.Empty(Stand.Served("write register"))
-
+        ' The password dialog opens after the edit, and the edit survives it.
         EditWord0()
         ComCmd.WConfig = True
-        Assert.Contains("模块配置写入完成", Stand.Cycle(Main, Function() Not ComCmd.WConfig))
+        Assert.Contains("模块配置写入完成", Stand.Cycle(Main, Function() Not ComCmd.WConfig, "1001"))
         Assert.Equal({"COM1 fun 6 write register 60001 value 26214", "COM1 fun 6 write register 0 value 11"}, Stand.Served("write register"))
+        Assert.Equal(11, CInt(CType(fr, HFW.FrmConfig).DataGridView1.Rows(0).Cells(1).Value))
+
+        JZDataBuf(0) = 1111
+        ComCmd.WriteJZData = (1 << 16) Or 305
+        Stand.Cycle(Main, Function() ComCmd.WriteJZData = 0)
+        Assert.Empty(Stand.Served("write register 305"))
     End Sub
 
     <Fact>

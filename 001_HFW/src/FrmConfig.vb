@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Config screen of the built-in models: one row per named IndataConfig word. MainF toggles
-''' Enabled after a read (ReadWriteFlag True: show IndataConfig) and before a write (False: store
-''' the edits into IndataConfig).
+''' Enabled after a read (ReadWriteFlag True: show IndataConfig); an edit goes into IndataConfig
+''' as it is made.
 ''' </summary>
 Public Class FrmConfig
 
@@ -16,17 +16,21 @@ Public Class FrmConfig
 
     Private Sub FrmConfig_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.EnabledChanged
         Linguister()
+        DataGridView1.EndEdit()
         If ReadWriteFlag Then
             For Each row As DataGridViewRow In DataGridView1.Rows
                 row.Cells(1).Value = IndataConfig(row.Tag)
             Next
-        Else
-            DataGridView1.EndEdit()
-            For Each row As DataGridViewRow In DataGridView1.Rows
-                ' A cell without a number keeps the word as it was.
-                If IsNumeric(row.Cells(1).Value) Then IndataConfig(row.Tag) = row.Cells(1).Value
-            Next
         End If
+    End Sub
+
+    ''' <summary>
+    ''' An edit goes into its word at once, so that what a dialog's Enabled toggle shows back is the
+    ''' edit. A cell without a number keeps the word as it was.
+    ''' </summary>
+    Private Sub DataGridView1_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
+        Dim row As DataGridViewRow = DataGridView1.Rows(e.RowIndex)
+        If e.ColumnIndex = 1 AndAlso row.Tag IsNot Nothing AndAlso IsNumeric(row.Cells(1).Value) Then IndataConfig(row.Tag) = row.Cells(1).Value
     End Sub
 
     ''' <summary>

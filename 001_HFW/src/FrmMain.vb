@@ -163,9 +163,6 @@ Public Class FrmMain
     Private Sub SwitchLanguage(ByVal lang As String)
         InitValue(1) = lang
         Language = IIf(lang = "0", SmartGen.Common._Language.SimpChinese, SmartGen.Common._Language.English)
-        ' The relabel below toggles Enabled on FrmConfig; with the flag False that keeps its edits
-        ' instead of showing the last read values over them.
-        ReadWriteFlag = False
         changeLanguage(IIf(lang = "0", "zh-CN", "en"), Me)
         Linguister()
         If controller IsNot Nothing Then controller.LoadTree(TreeView1)
