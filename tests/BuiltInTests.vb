@@ -70,24 +70,31 @@ Public Class BuiltInTests
     <Fact>
     Public Sub EventLogIsReadAndCleared()
         ComCmd.ReadEventLog = True
-        Assert.Contains("读历史记录成功", Stand.Cycle(Main, Function() Not ComCmd.ReadEventLog))
-        Assert.Equal("2025/01/15" & vbCrLf & "17:05:00", SmartGen.Common.EventLog(2, 0))
-        Assert.Equal("强制分断", SmartGen.Common.EventLog(2, 5))
-        Assert.Equal("A电源缺相", SmartGen.Common.EventLog(0, 6))
+        Dim shown As List(Of String) = Stand.Cycle(Main, Function() Not ComCmd.ReadEventLog)
+        Assert.Equal({"读历史记录成功", "历史记录"}, shown.Take(2))
+        Assert.Equal(3, shown.Count - 2)
+        Assert.StartsWith("2024/12/01" & vbCrLf & "08:30:15|UA1=230" & vbCrLf & "UB1=231", shown(2))
+        Assert.Contains("|A电源缺相|", shown(2))
+        Assert.Contains("2025/01/15" & vbCrLf & "17:05:00|", shown(4))
+        Assert.Contains("|50.1|49.9|强制分断|", shown(4))
 
         ComCmd.ClrEventLog = True
         Assert.Contains("清除历史记录成功", Stand.Cycle(Main, Function() Not ComCmd.ClrEventLog, "1001"))
         ComCmd.ReadEventLog = True
-        Stand.Cycle(Main, Function() Not ComCmd.ReadEventLog)
-        Assert.Null(SmartGen.Common.EventLog(0, 0))
+        Assert.Equal({"读历史记录成功", "历史记录"}, Stand.Cycle(Main, Function() Not ComCmd.ReadEventLog))
     End Sub
 
     <Fact>
-    Public Sub CalibrationIsRead()
+    Public Sub LiveAndCalibrationWordsShowByRegister()
+        Dim grid As DataGridView = CType(fr, HFW.FrmConfig).DataGridView2
+        Dim shown = Function() grid.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CStr(r.Cells(1).Value))
+        ZJDataTime(3) = 0
         JZSJData(14) = 0
         ComCmd.ReadJZData = True
-        Stand.Cycle(Main, Function() JZSJData(14) = 1000)
-        Assert.Equal(1002US, ZJDataTime(3))
+        Stand.Cycle(Main, Function() shown().ContainsKey("434") AndAlso shown()("434") = "1000")
+        Assert.Equal("230", shown()("200"))
+        Assert.Equal("0, 2, 3, 17, 33, 34, 60", shown()("线圈 0-63"))
+        Assert.Equal("1002", shown()("303"))
     End Sub
 
     <Fact>

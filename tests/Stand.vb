@@ -4,7 +4,7 @@ Imports System.Linq
 ''' <summary>
 ''' Test helpers: the device stand-in started fresh with a data file in the working folder, the
 ''' main window started as the program starts it, and an answer for the message boxes and dialogs
-''' a step shows.
+''' a step shows (their texts, and a dialog's grid rows).
 ''' </summary>
 Module Stand
     Public ReadOnly Log As New List(Of String)
@@ -98,6 +98,11 @@ Module Stand
                                    ElseIf f.Modal Then
                                        Dim m = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                        texts.Add(If(m Is Nothing, f.Text, CStr(m.GetValue(f))))
+                                       For Each g As DataGridView In f.Controls.OfType(Of DataGridView)()
+                                           For Each r As DataGridViewRow In g.Rows
+                                               texts.Add(String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value))))
+                                           Next
+                                       Next
                                        f.Close()
                                    End If
                                Next

@@ -203,6 +203,7 @@ Module MainF
                 If ComCmd.ReadEventLog = False Then Exit Sub
                 If ReadEventlog() = True Then
                     MsgBox(Info(info_Text.读历史记录成功))
+                    Call New FrmEventLog().ShowDialog()
                 Else
                     MsgBox(Info(info_Text.读历史记录失败))
                 End If
