@@ -116,6 +116,16 @@ Public Class BuiltInTests
         Assert.Equal("A电源过压值=10", lines(0))
         Assert.Contains("系统设置=A电源-发电", lines)
         Assert.Contains("输入口=远程停机", lines)
+
+        ' A temporary file that can't be opened is reported, and nothing is printed.
+        Dim file As String = IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm")
+        IO.File.Delete(file)
+        IO.Directory.CreateDirectory(file)
+        Try
+            Assert.Equal({"打印发生错误"}, Stand.Answering(AddressOf HFW.PrintConfig.CmdPrintClick))
+        Finally
+            IO.Directory.Delete(file)
+        End Try
     End Sub
 
     <Fact>

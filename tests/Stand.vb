@@ -84,9 +84,9 @@ Module Stand
 
     ''' <summary>
     ''' Runs an action and closes each modal window it opens (message boxes with their default
-    ''' button); returns the windows' texts.
+    ''' button, or with the result given); returns the windows' texts.
     ''' </summary>
-    Function Answering(ByVal action As Action, Optional ByVal password As String = Nothing) As List(Of String)
+    Function Answering(ByVal action As Action, Optional ByVal password As String = Nothing, Optional ByVal result As DialogResult = DialogResult.None) As List(Of String)
         Dim texts As New List(Of String)
         Dim t As New Timer
         t.Interval = 100
@@ -103,7 +103,7 @@ Module Stand
                                                texts.Add(String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value))))
                                            Next
                                        Next
-                                       f.Close()
+                                       If result = DialogResult.None Then f.Close() Else f.DialogResult = result
                                    End If
                                Next
                            End Sub

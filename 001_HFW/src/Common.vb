@@ -410,7 +410,7 @@ Time99:     ReadWriteData = False
 
             ' InData keeps at least 55 entries and its old values; it grows further in the copy
             ' below when needed.
-            ReDim Preserve InData(54)
+            If InData Is Nothing OrElse InData.Length < 55 Then ReDim Preserve InData(54)
             ' For config reads the start address picks an offset into InData, so blocks read
             ' separately land side by side. The BQ3H block at HAT560_RConfig_InitAddr +
             ' HAT560_WConfig_Addr2 lands at index 51, just after the 51-register first block. A
@@ -453,9 +453,11 @@ Time99:     ReadWriteData = False
             End If
             If Not ReadWriteData Then
                 ' validNum is set once per call, so the three attempts are shared by every chunk
-                ' of the request, not given to each chunk.
+                ' of the request, not given to each chunk; after the last failure the call ends
+                ' with False.
                 validNum -= 1 '好像这就是重试3次功能,如果失败用3次尝试再失败放弃,有时这个功能用于连接试4次就可以了
                 If validNum > 0 Then GoTo Time99 '失败了从重试他validNum大于0连接
+                GoTo ComError
             End If
             ' Only reads continue; functions 1, 5 and 6 always stop after one request.
             If Not (DataLeng > Max_Reg_Num And FunNum <> 1 And FunNum <> 5 And FunNum <> 6) Then Exit Do '超过可连接数量就循环读完

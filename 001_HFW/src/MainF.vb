@@ -363,7 +363,7 @@ Module MainF
 
 
     Public Function WriteConfig() As Boolean
-        Dim Add As UShort = 0
+        Dim Add As Integer = 0
         Dim Addr As UShort = 0
         Dim cmdWrite As Boolean = False
         If Com_Hold = True Then Exit Function

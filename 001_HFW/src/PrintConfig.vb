@@ -25,10 +25,10 @@ Module PrintConfig
 		Dim FileName As String
 		Dim OutFile As System.IO.StreamWriter
 		FileName = Application.StartupPath & "\PrintConfigTemp.hgm"
-		' False overwrites the file, so each run prints only the current settings, one
-		' "name=value" line per setting.
-		OutFile = My.Computer.FileSystem.OpenTextFileWriter(FileName, False)
 		Try
+			' False overwrites the file, so each run prints only the current settings, one
+			' "name=value" line per setting.
+			OutFile = My.Computer.FileSystem.OpenTextFileWriter(FileName, False)
 			' GetName reads the labels loaded by the init call in each branch, so the init must
 			' run before any GetName call.
 			If InitValue(0) = "BQ3H" Then
@@ -150,7 +150,7 @@ Module PrintConfig
 		Finally
 			' The writer has to be closed before pd_BeginPrint reopens the same file for reading.
 			' Finally also runs after the Exit Sub in the Catch.
-			OutFile.Close()
+			If OutFile IsNot Nothing Then OutFile.Close()
 		End Try
 
 		'打印配置表
@@ -167,7 +167,7 @@ Module PrintConfig
 			PrintPreviewDialog1.WindowState = FormWindowState.Maximized
 			PrintPreviewDialog1.ShowDialog()
 		Catch ex As Exception
-			streamToPrint.Close()
+			If streamToPrint IsNot Nothing Then streamToPrint.Close()
 			MsgBox(Info(info_Text.打印发生错误))
 		End Try
 
@@ -198,6 +198,8 @@ Module PrintConfig
 		Dim y As Single
 		Dim count As Integer
 		Dim Num As Integer = 0
+		Dim titleFont As New Font("Arial", 14)
+		Dim drawFormat As New StringFormat()
 
 		count = 0
 		x = ev.MarginBounds.Left - 50
@@ -211,11 +213,11 @@ Module PrintConfig
 
 		PageNum = PageNum + 1  '页码加一
 		If InitValue(1) = 0 Then
-			ev.Graphics.DrawString("BQ3H配置", New Font("Arial", 14), Brushes.Black, x, 10, New StringFormat())
-			ev.Graphics.DrawString("页:" & PageNum, New Font("Arial", 10), Brushes.Black, ev.MarginBounds.Width - 50, 30, New StringFormat())
+			ev.Graphics.DrawString("BQ3H配置", titleFont, Brushes.Black, x, 10, drawFormat)
+			ev.Graphics.DrawString("页:" & PageNum, printFont, Brushes.Black, ev.MarginBounds.Width - 50, 30, drawFormat)
 		Else
-			ev.Graphics.DrawString("BQ3H Config", New Font("Arial", 14), Brushes.Black, x, 10, New StringFormat())
-			ev.Graphics.DrawString("Page:" & PageNum, New Font("Arial", 10), Brushes.Black, ev.MarginBounds.Width - 50, 30, New StringFormat())
+			ev.Graphics.DrawString("BQ3H Config", titleFont, Brushes.Black, x, 10, drawFormat)
+			ev.Graphics.DrawString("Page:" & PageNum, printFont, Brushes.Black, ev.MarginBounds.Width - 50, 30, drawFormat)
 		End If
 
 		While count < Num
@@ -227,10 +229,10 @@ Module PrintConfig
 			' right, starting again at y.
 			If count < (Num / 2) Then
 				lineCount = y + count * printFont.GetHeight(ev.Graphics)
-				ev.Graphics.DrawString(line, printFont, Brushes.Black, x, lineCount, New StringFormat())
+				ev.Graphics.DrawString(line, printFont, Brushes.Black, x, lineCount, drawFormat)
 			Else
 				lineCount = y + (count - (Num / 2)) * printFont.GetHeight(ev.Graphics)
-				ev.Graphics.DrawString(line, printFont, Brushes.Black, x + 350, lineCount, New StringFormat())
+				ev.Graphics.DrawString(line, printFont, Brushes.Black, x + 350, lineCount, drawFormat)
 			End If
 
 			count = count + 1
@@ -243,6 +245,8 @@ Module PrintConfig
 		Else
 			ev.HasMorePages = False
 		End If
+		titleFont.Dispose()
+		drawFormat.Dispose()
 
 	End Sub
 End Module

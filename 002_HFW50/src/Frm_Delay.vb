@@ -51,7 +51,11 @@ Public Class Frm_Delay
     ''' </summary>
     Private Sub ReadValue()
         Try
+            ' The cut-off goes in without its change handler, which would clamp it against the
+            ' reset value still shown; setting the reset next checks the two from the table.
+            EditConfig_1_Change = True
             EditConfig_1.CValue = Define_HFW50.BigConfig_1000.ConfigList(2).IndataValue
+            EditConfig_1_Change = False
             EditConfig_2.CValue = Define_HFW50.BigConfig_1000.ConfigList(3).IndataValue
             EditConfig_3.CValue = Define_HFW50.BigConfig_1000.ConfigList(4).IndataValue
             EditConfig_4.CValue = Define_HFW50.BigConfig_1000.ConfigList(5).IndataValue
