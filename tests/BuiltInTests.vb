@@ -112,13 +112,13 @@ Public Class BuiltInTests
     Public Sub PrintWritesTheConfigWithLabelsAndValueTexts()
         ReadConfig()
         Assert.DoesNotContain("打印发生错误", Stand.Answering(AddressOf HFW.PrintConfig.CmdPrintClick))
-        Dim lines() As String = IO.File.ReadAllLines(IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm"))
+        Dim file As String = IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm")
+        Dim lines() As String = IO.File.ReadAllLines(file)
         Assert.Equal("A电源过压值=10", lines(0))
         Assert.Contains("系统设置=A电源-发电", lines)
         Assert.Contains("输入口=远程停机", lines)
 
         ' A temporary file that can't be opened is reported, and nothing is printed.
-        Dim file As String = IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm")
         IO.File.Delete(file)
         IO.Directory.CreateDirectory(file)
         Try
