@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export HFW_ROOT=$PWD MONO_IOMAP=all
-dotnet build 002_HFW50/src/HFW50.vbproj -nologo -v q
+dotnet build HFW50/HFW50.vbproj -nologo -v q
 dotnet build stubs/Device/Device.vbproj -nologo -v q
 gcc -shared -fPIC -o bin/ptyshim.so stubs/ptyshim.c -ldl
 export LD_PRELOAD=$PWD/bin/ptyshim.so
