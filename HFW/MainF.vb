@@ -397,11 +397,10 @@ Module MainF
                 End If
                 If cmdWrite = False Then
                     If ReadWriteData(0, 6, Addr, IndataConfig(Add), 0) = False Then
-                        ' The style flags add up to RetryCancel (1 + 4 = 5) with an exclamation
-                        ' icon (16 + 32 = 48). Retry steps Add back by one so the For increment
-                        ' repeats the same word; Cancel jumps to RETURNPROC with the bar below
-                        ' 100, so the call returns False.
-                        If MsgBox(Info(info_Text.写入数据失败), MsgBoxStyle.OkCancel Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question) = MsgBoxResult.Retry Then
+                        ' Retry steps Add back by one so the For increment repeats the same
+                        ' word; Cancel jumps to RETURNPROC with the bar below 100, so the call
+                        ' returns False.
+                        If MsgBox(Info(info_Text.写入数据失败), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Exclamation) = MsgBoxResult.Retry Then
                             Add = Add - 1
                         Else
                             GoTo RETURNPROC
