@@ -45,31 +45,27 @@ Public Class Frm_Delay
         ReadValue()
     End Sub
 
-    ''' <summary>
-    ''' The ConfigList slots do not follow the on-screen order. Each slot here must match the one
-    ''' WriteValue uses for the same control.
-    ''' </summary>
     Private Sub ReadValue()
         Try
             ' The cut-off goes in without its change handler, which would clamp it against the
             ' reset value still shown; setting the reset next checks the two from the table.
             EditConfig_1_Change = True
-            EditConfig_1.CValue = Define_HFW50.BigConfig_1000.ConfigList(2).IndataValue
+            EditConfig_1.CValue = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.断开温度).IndataValue
             EditConfig_1_Change = False
-            EditConfig_2.CValue = Define_HFW50.BigConfig_1000.ConfigList(3).IndataValue
-            EditConfig_3.CValue = Define_HFW50.BigConfig_1000.ConfigList(4).IndataValue
-            EditConfig_4.CValue = Define_HFW50.BigConfig_1000.ConfigList(5).IndataValue
-            EditConfig_5.CValue = Define_HFW50.BigConfig_1000.ConfigList(8).IndataValue
-            ComboBox1.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(6).IndataValue
-            ComboBox2.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(7).IndataValue
-            ComboBox3.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(0).IndataValue
+            EditConfig_2.CValue = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.复位温度).IndataValue
+            EditConfig_3.CValue = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.工作温度).IndataValue
+            EditConfig_4.CValue = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.工作时间).IndataValue
+            EditConfig_5.CValue = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.模块地址).IndataValue
+            ComboBox1.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.工作模式).IndataValue
+            ComboBox2.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.上电模式).IndataValue
+            ComboBox3.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.语言).IndataValue
             ' Shows the stored password as four digits, so 42 becomes "0042". WriteValue turns it
             ' back into 42 through Val.
-            TextBox1.Text = Format(Define_HFW50.BigConfig_1000.ConfigList(1).IndataValue, "0000")
-            ComboBox4.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(10).IndataValue
-            ComboBox5.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(9).IndataValue
-            ComboBox6.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(12).IndataValue
-            ComboBox7.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(11).IndataValue
+            TextBox1.Text = Format(Define_HFW50.BigConfig_1000.ConfigList(Config_1000.密码).IndataValue, "0000")
+            ComboBox4.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输入口有效类型).IndataValue
+            ComboBox5.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输入口输入类型).IndataValue
+            ComboBox6.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输出口有效类型).IndataValue
+            ComboBox7.SelectedIndex = Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输出口输出类型).IndataValue
         Catch ex As Exception
             MsgBox(Text & " - ReadValue() Error!", MsgBoxStyle.Information, "提示")
         End Try
@@ -77,21 +73,21 @@ Public Class Frm_Delay
 
     Private Sub WriteValue()
         Try
-            Define_HFW50.BigConfig_1000.ConfigList(2).IndataValue = EditConfig_1.CValue
-            Define_HFW50.BigConfig_1000.ConfigList(3).IndataValue = EditConfig_2.CValue
-            Define_HFW50.BigConfig_1000.ConfigList(4).IndataValue = EditConfig_3.CValue
-            Define_HFW50.BigConfig_1000.ConfigList(5).IndataValue = EditConfig_4.CValue
-            Define_HFW50.BigConfig_1000.ConfigList(8).IndataValue = EditConfig_5.CValue
-            Define_HFW50.BigConfig_1000.ConfigList(6).IndataValue = ComboBox1.SelectedIndex
-            Define_HFW50.BigConfig_1000.ConfigList(7).IndataValue = ComboBox2.SelectedIndex
-            Define_HFW50.BigConfig_1000.ConfigList(0).IndataValue = ComboBox3.SelectedIndex
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.断开温度).IndataValue = EditConfig_1.CValue
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.复位温度).IndataValue = EditConfig_2.CValue
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.工作温度).IndataValue = EditConfig_3.CValue
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.工作时间).IndataValue = EditConfig_4.CValue
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.模块地址).IndataValue = EditConfig_5.CValue
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.工作模式).IndataValue = ComboBox1.SelectedIndex
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.上电模式).IndataValue = ComboBox2.SelectedIndex
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.语言).IndataValue = ComboBox3.SelectedIndex
             ' Val gives 0 for an empty or non-numeric box, so a blank password is stored as 0.
-            Define_HFW50.BigConfig_1000.ConfigList(1).IndataValue = Val(TextBox1.Text)
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.密码).IndataValue = Val(TextBox1.Text)
 
-            Define_HFW50.BigConfig_1000.ConfigList(10).IndataValue = ComboBox4.SelectedIndex
-            Define_HFW50.BigConfig_1000.ConfigList(9).IndataValue = ComboBox5.SelectedIndex
-            Define_HFW50.BigConfig_1000.ConfigList(12).IndataValue = ComboBox6.SelectedIndex
-            Define_HFW50.BigConfig_1000.ConfigList(11).IndataValue = ComboBox7.SelectedIndex
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输入口有效类型).IndataValue = ComboBox4.SelectedIndex
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输入口输入类型).IndataValue = ComboBox5.SelectedIndex
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输出口有效类型).IndataValue = ComboBox6.SelectedIndex
+            Define_HFW50.BigConfig_1000.ConfigList(Config_1000.输出口输出类型).IndataValue = ComboBox7.SelectedIndex
         Catch ex As Exception
             MsgBox(Text & " - WriteValue() Error!", MsgBoxStyle.Information, "提示")
         End Try

@@ -57,7 +57,7 @@ Module WorkMain_HFW50
                     Array.Copy(InData, RealTimeByteData, RealTimeByteData.Length)
                     If ComCmd.RMonitorConfig Then
                         If ReadWriteData(ModAddr, 3,
-                           Mod_Enum_HFW50.Addr_Monitor, 16, 0) = False Then
+                           Mod_Enum_HFW50.Addr_Monitor, Monitor.总数, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
@@ -66,12 +66,12 @@ Module WorkMain_HFW50
                     End If
                     If ComCmd.ReadJZData Then
                         ''基准数据处理
-                        If ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Monitor, 16, 0) = False Then
+                        If ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Monitor, Monitor.总数, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
                         Array.Copy(InData, RealTimeData, RealTimeData.Length)
-                        If ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Adjust_9000, 1, 0) = False Then
+                        If ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Adjust_9000, Adjust.总数, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
@@ -247,16 +247,16 @@ Module WorkMain_HFW50
 
     Public Sub RestoreInitPassword()
         IFWriteContrPassword = False
-        ' This runs after every upload and download, so an edited value in entry 1 never outlasts
-        ' a single transfer.
-        BigConfig_1000.ConfigList(1).IndataValue = BigConfig_1000.ConfigList(1).InitValue
+        ' This runs after every upload and download, so an edited password never outlasts a single
+        ' transfer.
+        BigConfig_1000.ConfigList(Config_1000.密码).IndataValue = BigConfig_1000.ConfigList(Config_1000.密码).InitValue
     End Sub
 
     Public Enum ReadPWResult : 通讯失败 : 密码正确 : 密码错误 : End Enum
 
 
     Public Function ReadModulePassword() As ReadPWResult
-        If (ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Config_1000 + 1, 1, 0)) = False Then
+        If (ReadWriteData(ModAddr, 3, Mod_Enum_HFW50.Addr_Config_1000 + Config_1000.密码, 1, 0)) = False Then
             Return ReadPWResult.通讯失败
         End If
         ' The module's current password is stored before the dialog opens. Any dialog result other

@@ -103,7 +103,7 @@ Public Class HFW50Tests
         IO.File.WriteAllText(file, "<Controller><Info><IFWriteContrPassword>0</IFWriteContrPassword></Info>" &
                              "<Config><Config_1000><N0001 Value=""1"" /><N0002 Value=""70000"" /></Config_1000></Config></Controller>")
         Assert.False(New HFW50.HFW50("HFW50-12V").LoadFile(file))
-        Assert.Equal(1US, BigConfig_1000.ConfigList(0).IndataValue)
+        Assert.Equal(1US, BigConfig_1000.ConfigList(Config_1000.语言).IndataValue)
     End Sub
 
     <Fact>
