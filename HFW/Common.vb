@@ -191,8 +191,8 @@ OpenComError:
         ReDim DataB(7)
         DataB(0) = Addr
         DataB(1) = FunNum
-        DataB(2) = (StartAddr + 0) >> 8
-        DataB(3) = (StartAddr + 0) And &HFF
+        DataB(2) = StartAddr >> 8
+        DataB(3) = StartAddr And &HFF
         DataB(4) = DataN >> 8
         DataB(5) = DataN And &HFF
 
@@ -206,7 +206,7 @@ OpenComError:
         Calc_CRC(DataB(5))
         DataB(6) = CRCL
         DataB(7) = CRCH
-        debugPrint(String.Concat(Format(Now(), "yyyy-MM-dd HH:mm:ss.fff").ToString(), "ReadWriteData", IIf(USB_Com, "USB", "COM"), "发送数据", vbTab, ByteArray2HexString(DataB)))
+        debugPrint(String.Concat(Format(Now(), "yyyy-MM-dd HH:mm:ss.fff"), "ReadWriteData", IIf(USB_Com, "USB", "COM"), "发送数据", vbTab, ByteArray2HexString(DataB)))
 
         If USB_Com Then
             If USB_HID.WriteReport(DataB) = 0 Then
@@ -248,7 +248,7 @@ OpenComError:
         Com_Hold = False
         Return True
 ComError:
-10:     If Not ReadWriteDataNoVerify Then
+        If Not ReadWriteDataNoVerify Then
             ComData_Err = True
         Else
             ComData_Err = False
@@ -257,8 +257,7 @@ ComError:
     End Function
     Public Function ReadWriteData(ByVal Addr As Byte, ByVal FunNum As Byte, ByVal StartAddr As UInt16, ByVal DataLeng As UInt16, Optional ByVal ByteNum As UInt16 = 0) As Boolean
         debugPrint("#############880 波特率" & COM.BaudRate, False)
-        Dim strr As String = Format(Now(), "yyyy-MM-dd HH:mm:ss.fff").ToString() & "ReadWriteData功能码" & FunNum & "停止位" & COM.StopBits & "起始地址" & vbTab & CType(StartAddr, String) & "长度" & CType(DataLeng, String)
-        debugPrint(strr, False)
+        debugPrint(Format(Now(), "yyyy-MM-dd HH:mm:ss.fff") & "ReadWriteData功能码" & FunNum & "停止位" & COM.StopBits & "起始地址" & vbTab & StartAddr & "长度" & DataLeng, False)
         Dim DataB() As Byte
         Dim n, DataN, DataNum, Max_Reg_Num, ChangeLeng As UInt16
         Dim validNum As Byte = 3
@@ -279,7 +278,7 @@ ComError:
                 Max_Reg_Num = 93
                 If YzCode = 255 Then YzCode = 0
                 ' On USB the address byte becomes a rolling number from 1 to 255 instead of Addr.
-                ' It advances once per chunk; a retry jumps to Time99 below and reuses the same
+                ' It advances once per chunk; a retry jumps to Retry below and reuses the same
                 ' number.
                 YzCode += 1
                 Addr = YzCode
@@ -295,7 +294,7 @@ ComError:
             End If
 
 ' Retry entry point. ByteNum is already set on a retry, so the reply length is taken as it stands.
-Time99:     ReadWriteData = False
+Retry:      ReadWriteData = False
 
             If Com_Err Then GoTo ComError
 
@@ -357,7 +356,7 @@ Time99:     ReadWriteData = False
             Calc_CRC(DataB(5))
             DataB(6) = CRCL
             DataB(7) = CRCH
-            debugPrint(String.Concat(Format(Now(), "yyyy-MM-dd HH:mm:ss.fff").ToString(), "ReadWriteData", IIf(USB_Com, "USB", "COM"), "发送数据", vbTab, ByteArray2HexString(DataB)))
+            debugPrint(String.Concat(Format(Now(), "yyyy-MM-dd HH:mm:ss.fff"), "ReadWriteData", IIf(USB_Com, "USB", "COM"), "发送数据", vbTab, ByteArray2HexString(DataB)))
 
             If USB_Com Then
                 If USB_HID.WriteReport(DataB) = 0 Then
@@ -398,7 +397,7 @@ Time99:     ReadWriteData = False
                 COM.Read(DataB, 0, ByteNum)
                 COM.DiscardInBuffer()
             End If
-            debugPrint(String.Concat(Format(Now(), "yyyy-MM-dd HH:mm:ss.fff").ToString(), "ReadWriteData收到数据" & vbTab & ByteArray2HexString(DataB)))
+            debugPrint(String.Concat(Format(Now(), "yyyy-MM-dd HH:mm:ss.fff"), "ReadWriteData收到数据" & vbTab & ByteArray2HexString(DataB)))
 
             CRCH = &HFF
             CRCL = &HFF
@@ -456,7 +455,7 @@ Time99:     ReadWriteData = False
                 ' of the request, not given to each chunk; after the last failure the call ends
                 ' with False.
                 validNum -= 1 '好像这就是重试3次功能,如果失败用3次尝试再失败放弃,有时这个功能用于连接试4次就可以了
-                If validNum > 0 Then GoTo Time99 '失败了从重试他validNum大于0连接
+                If validNum > 0 Then GoTo Retry '失败了从重试他validNum大于0连接
                 GoTo ComError
             End If
             ' Only reads continue; functions 1, 5 and 6 always stop after one request.
@@ -467,7 +466,7 @@ Time99:     ReadWriteData = False
             ByteNum = 0
         Loop
 ComError:
-10:     If Not ReadWriteData Then
+        If Not ReadWriteData Then
             ComData_Err = True
         Else
             ComData_Err = False
@@ -524,7 +523,7 @@ ComError:
     ''' Tests bit d1 mod 16 of BitData(D).
     ''' </summary>
     Public Function BitDataN(ByVal D As UInt16, ByVal d1 As UInt16) As Boolean
-        Return IIf(((BitData(D) >> (d1 And &HF)) And &H1) = &H1, True, False)
+        Return ((BitData(D) >> (d1 And &HF)) And &H1) = &H1
     End Function
     ''' <summary>
     ''' Formats Sec * multiple; with multiple 0.1, 125 gives "12.5s". Zero-valued units are dropped:
@@ -630,7 +629,7 @@ ComError:
 
     End Function
     Public Function BitState(ByVal Data As UInt16, ByVal D As UInt16) As Boolean
-        Return IIf(((Data >> (D Mod 16)) And &H1) = &H1, True, False)
+        Return ((Data >> (D Mod 16)) And &H1) = &H1
     End Function
 
     Public Sub SetLed(ByVal N As UInt16, ByVal N1 As UInt16, ByRef Pic As PictureBox, Optional ByVal IsShow As Boolean = False)
@@ -707,7 +706,7 @@ ComError:
     ''' holds the A-side status in its low byte and the B-side status in its high byte.
     ''' </summary>
     Private Sub ReadEvent(ByVal Num As Integer)
-        EventLog(Num, 0) = "20" + CStr(Hex(InData(0) >> 8)).PadLeft(2, "0") + "/" + CStr(Hex(InData(0) And &HFF)).PadLeft(2, "0") + "/" + CStr(Hex(InData(1) >> 8)).PadLeft(2, "0") + vbCrLf + CStr(Hex(InData(1) And &HFF)).PadLeft(2, "0") + ":" + CStr(Hex(InData(2) >> 8)).PadLeft(2, "0") + ":" + CStr(Hex(InData(2) And &HFF)).PadLeft(2, "0")
+        EventLog(Num, 0) = "20" + Hex(InData(0) >> 8).PadLeft(2, "0") + "/" + Hex(InData(0) And &HFF).PadLeft(2, "0") + "/" + Hex(InData(1) >> 8).PadLeft(2, "0") + vbCrLf + Hex(InData(1) And &HFF).PadLeft(2, "0") + ":" + Hex(InData(2) >> 8).PadLeft(2, "0") + ":" + Hex(InData(2) And &HFF).PadLeft(2, "0")
 
         EventLog(Num, 1) = "UA1=" + CType(InData(3), String) + vbCrLf + "UB1=" + CType(InData(4), String) + vbCrLf + "UC1=" + CType(InData(5), String)
         EventLog(Num, 2) = "UA2=" + CType(InData(6), String) + vbCrLf + "UB2=" + CType(InData(7), String) + vbCrLf + "UC2=" + CType(InData(8), String)
@@ -726,15 +725,15 @@ ComError:
     ''' unknown codes give " ".
     ''' </summary>
     Public Function Event_Type(ByVal TypeNum As Byte) As String
-        Dim verion As Short
+        Dim version As Short
         Try
-            verion = (Val(ContrMonitorSofVersion.Replace("V", "").Replace("v", "")) * 10)
+            version = (Val(ContrMonitorSofVersion.Replace("V", "").Replace("v", "")) * 10)
         Catch ex As Exception
-            verion = 0
+            version = 0
         End Try
 
         Event_Type = ""
-        If verion >= 29 Then
+        If version >= 29 Then
             If (InitValue(1) = 0) Then
                 Select Case TypeNum
                     Case 0
@@ -963,7 +962,7 @@ ComError:
         On Error GoTo ComError
 
         Com_Hold = True
-Time88: Max_Reg_Num = 1040 \ 10
+NextChunk: Max_Reg_Num = 1040 \ 10
         If DataLeng > Max_Reg_Num Then
             DataN = Max_Reg_Num
         Else
@@ -974,7 +973,7 @@ Time88: Max_Reg_Num = 1040 \ 10
             If FrmMain.ToolStripProgressBar1.Value < 96 Then FrmMain.ToolStripProgressBar1.Value += 4
         End If
 
-Time99: ReadWriteZiKu = False
+Retry: ReadWriteZiKu = False
 
         If Com_Err Then GoTo ComError
 
@@ -1055,7 +1054,7 @@ Time99: ReadWriteZiKu = False
         ' False.
         If Not ReadWriteZiKu Then
             validNum -= 1 '好像这就是重试3次功能,如果失败用3次尝试再失败放弃,有时这个功能用于连接试4次就可以了
-            If validNum > 0 Then GoTo Time99 '失败了从重试他validNum大于0连接
+            If validNum > 0 Then GoTo Retry '失败了从重试他validNum大于0连接
             GoTo ComError
         End If
 
@@ -1063,11 +1062,11 @@ Time99: ReadWriteZiKu = False
         If DataLeng > Max_Reg_Num Then
             iPosition += Max_Reg_Num
             DataLeng = DataLeng - Max_Reg_Num
-            GoTo Time88
+            GoTo NextChunk
         End If
         ReadWriteZiKu = True
 ComError:
-10:     If Not ReadWriteZiKu Then
+        If Not ReadWriteZiKu Then
             ComData_Err = True
         Else
             ComData_Err = False
@@ -1157,14 +1156,14 @@ ComError:
             Try
                 ErrorLen = FileLen(errorLogFile)
                 If 524288 < ErrorLen Then '最大个数相当于0.5MB,50000多行 
-                    FileCopy(errorLogFile, errorLogFile & Format(Now(), "yyyyMMddHHmmss").ToString() & ".txt")
+                    FileCopy(errorLogFile, errorLogFile & Format(Now(), "yyyyMMddHHmmss") & ".txt")
                     File.Create(errorLogFile).Close()
                 End If
                 File.AppendAllText(errorLogFile, msg & vbCrLf)
                 If File.Exists(logFile) Then
                     ErrorLen = FileLen(logFile)
                     If 524288 < ErrorLen Then '最大个数相当于0.5MB,50000多行
-                        FileCopy(logFile, logFile & Format(Now(), "yyyyMMddHHmmss").ToString() & ".txt")
+                        FileCopy(logFile, logFile & Format(Now(), "yyyyMMddHHmmss") & ".txt")
                         File.Create(logFile).Close()
                     End If
                     File.AppendAllText(logFile, msg & vbCrLf)
@@ -1189,7 +1188,7 @@ ComError:
             If File.Exists(logFile) Then
                 ErrorLen = FileLen(logFile)
                 If 524288 < ErrorLen Then '最大个数相当于0.5MB,50000多行 
-                    FileCopy(logFile, logFile & Format(Now(), "yyyyMMddHHmmss").ToString() & ".txt")
+                    FileCopy(logFile, logFile & Format(Now(), "yyyyMMddHHmmss") & ".txt")
                     File.Create(logFile).Close()
                 End If
                 File.AppendAllText(logFile, msg & vbCrLf)
