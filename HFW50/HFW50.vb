@@ -95,12 +95,12 @@ Public Class HFW50
             writer.WriteStartElement("Config")
             writer.WriteStartElement(BigConfig_1000.Name)
             Dim TmpInt As Integer = 0
-            For Each aaa As Config In BigConfig_1000.ConfigList
+            For Each item As Config In BigConfig_1000.ConfigList
                 TmpInt += 1
                 ' Child names only number the entries (the third config becomes "N0003");
                 ' LoadBigConfig ignores the names and maps values back by position.
                 writer.WriteStartElement("N" & Format(TmpInt, "0000"))
-                writer.WriteAttributeString("Value", CStr(aaa.IndataValue))
+                writer.WriteAttributeString("Value", CStr(item.IndataValue))
                 writer.WriteEndElement()
             Next
             writer.WriteEndElement()
@@ -120,7 +120,7 @@ Public Class HFW50
             ' A missing IFWriteContrPassword element leaves node as Nothing, and the resulting
             ' exception makes LoadFile return False.
             Dim node As System.Xml.XmlNode = xmlDoc.SelectSingleNode("//IFWriteContrPassword")
-            IFWriteContrPassword = CBool(IIf(Val(node.InnerText) = 1, True, False))
+            IFWriteContrPassword = Val(node.InnerText) = 1
 
             '大参数
             LoadBigConfig(BigConfig_1000, xmlDoc)
@@ -145,11 +145,11 @@ Public Class HFW50
         ' A file without this section leaves the current values untouched.
         If node Is Nothing Then Exit Sub
 
-        For Each aa As System.Xml.XmlNode In node.ChildNodes
+        For Each child As System.Xml.XmlNode In node.ChildNodes
             ' Values are assigned in document order. Text that Val cannot read becomes 0, and a
             ' value outside 0–65535 makes CUShort throw, so LoadFile returns False with earlier
             ' entries already changed.
-            BigCon.ConfigList(i).IndataValue = CUShort(Val(aa.Attributes("Value").Value))
+            BigCon.ConfigList(i).IndataValue = CUShort(Val(child.Attributes("Value").Value))
             i += 1
         Next
     End Sub

@@ -78,7 +78,7 @@ Module Mod_Event
 
     Public 警告_Info_E() As String = {"Forced Open Warn"}
 
-    Public 故障_Info__C() As String = {"A电源合闸失败", "A电源分闸失败", "B电源合闸失败", "B电源分闸失败", _
+    Public 故障_Info_C() As String = {"A电源合闸失败", "A电源分闸失败", "B电源合闸失败", "B电源分闸失败", _
                                                 "强制分断故障报警", "发电机组A故障", "发电机组B故障", "开关脱扣报警", "AB同时合闸故障", "保留"}
 
     Public 故障_Info_TW() As String = {"A電源合閘失敗", "A電源分閘失敗", "B電源合閘失敗", "B電源分閘失敗", _
@@ -124,30 +124,28 @@ Module Mod_Event
         End If
 
         ' Header word 0 is the record count, word 1 the index used to reorder the records below.
-        Dim EventTotoalCount As Short = InData(0)
+        Dim EventTotalCount As Short = InData(0)
         Dim EventIndex As Short = InData(1)
 
         ' An empty log leaves one blank record, not an empty array.
-        If EventTotoalCount = 0 Then
+        If EventTotalCount = 0 Then
             ReDim EventRecord(0)
             Return True
         End If
 
-        ReDim EventRecord(EventTotoalCount - 1)
+        ReDim EventRecord(EventTotalCount - 1)
 
         ' Reads all records in one call, e.g. 10 events gives 130 words from address 10002.
-        If Not ReadWriteData(ModAddr, 3, EventAddr + 2, EventTotoalCount * FanWei, 0) Then
+        If Not ReadWriteData(ModAddr, 3, EventAddr + 2, EventTotalCount * FanWei, 0) Then
             Return False
         End If
 
         Dim EventNumber As Short = 0
 
-        Dim EndValue As Short = CType(EventTotoalCount * FanWei, Short) - 1
-        Dim STP As Short = FanWei
         ' i steps through record start offsets. Date bytes: 年月 = &H0318 gives year 24 from the low
         ' byte, month 3 from the high byte, printed as "2024-03"; 日时 and 分秒 likewise put day and
         ' minute low, hour and second high.
-        For i As Short = 0 To EndValue Step STP
+        For i As Short = 0 To EventTotalCount * FanWei - 1 Step FanWei
             ' 动作类型
             EventRecord(EventNumber).EventType = GetDisplayStr(Event_Type_C, Event_Type_TW, Event_Type_E, InData(i + Event_Index.事件) >> 8)
 
@@ -161,7 +159,7 @@ Module Mod_Event
                     EventRecord(EventNumber).EventItem = GetDisplayStr(警告_Info_C, 警告_Info_TW, 警告_Info_E, InData(i + Event_Index.事件) And &HFF)
 
                 Case 2
-                    EventRecord(EventNumber).EventItem = GetDisplayStr(故障_Info__C, 故障_Info_TW, 故障_Info_E, InData(i + Event_Index.事件) And &HFF)
+                    EventRecord(EventNumber).EventItem = GetDisplayStr(故障_Info_C, 故障_Info_TW, 故障_Info_E, InData(i + Event_Index.事件) And &HFF)
 
             End Select
 
@@ -190,14 +188,14 @@ Module Mod_Event
         ' Below 49 records, or with index 0, the whole list is reversed. Otherwise each side of
         ' the index is reversed in place, e.g. 50 records and index 10 reverse 0–9 and 10–49
         ' separately.
-        If EventTotoalCount < 49 Then
+        If EventTotalCount < 49 Then
             Array.Reverse(EventRecord)
         Else
             If EventIndex = 0 Then
                 Array.Reverse(EventRecord)
             Else
                 Array.Reverse(EventRecord, 0, EventIndex)
-                Array.Reverse(EventRecord, EventIndex, EventTotoalCount - EventIndex)
+                Array.Reverse(EventRecord, EventIndex, EventTotalCount - EventIndex)
             End If
         End If
         RaiseEvent ReadOverEvent()

@@ -11,7 +11,6 @@ Module WorkMain_HFW50
     ''' step 2.
     ''' </summary>
     Public Sub Main_BigCycle()
-        Dim TempJ As Integer
         Dim IF_PasswordChange As Boolean = False
         Try
             WorkNum += 1
@@ -203,7 +202,6 @@ Module WorkMain_HFW50
     Public Event Ev_ChangeTreeview As De_ChangeTreeview
 
     Public Function ReadModConfig(Optional ByVal WriteConfigNow As Boolean = False) As Boolean
-        Dim bRet As Boolean = False
         ProgressBarShow(5)
         If WriteConfigNow = True Then ExitButtonShow(True)
         If BigConfig_1000.ReadConfig() Then
@@ -217,8 +215,7 @@ Module WorkMain_HFW50
             ExitButtonShow(False)
             Return False
         End If
-        bRet = True
-        Return bRet
+        Return True
     End Function
 
     Public Function ReadMonitorConfig() As Boolean
