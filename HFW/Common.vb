@@ -1121,7 +1121,7 @@ ComError:
     End Function
 
     '解身份码
-    Public Function ReadMoudleInfo() As Boolean
+    Public Function ReadModuleInfo() As Boolean
         ' Register 13 holds the model code. Any other code leaves ContrMonitorName unchanged and
         ' still returns True.
         If Not ReadWriteData(ModAddr, 3, 0, 14) Then

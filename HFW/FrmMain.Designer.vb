@@ -46,11 +46,11 @@ Partial Class FrmMain
         Me.ToolStripTextBox4 = New System.Windows.Forms.ToolStripTextBox
         Me.ToolStripProgressBar1 = New System.Windows.Forms.ToolStripProgressBar
         Me.TreeView1 = New System.Windows.Forms.TreeView
-        Me.TopLable = New System.Windows.Forms.Label
+        Me.TopLabel = New System.Windows.Forms.Label
         Me.Button1 = New System.Windows.Forms.Button
         Me.MenuStrip1.SuspendLayout()
         Me.ToolStrip1.SuspendLayout()
-        Me.TopLable.SuspendLayout()
+        Me.TopLabel.SuspendLayout()
         Me.SuspendLayout()
         '
         'TmrMain
@@ -187,18 +187,18 @@ Partial Class FrmMain
         Me.TreeView1.Size = New System.Drawing.Size(180, 680)
         Me.TreeView1.TabIndex = 2
         '
-        'TopLable
+        'TopLabel
         '
-        Me.TopLable.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.TopLable.Controls.Add(Me.Button1)
-        Me.TopLable.Dock = System.Windows.Forms.DockStyle.Top
-        Me.TopLable.Font = New System.Drawing.Font("宋体", 14.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
-        Me.TopLable.ForeColor = System.Drawing.Color.Blue
-        Me.TopLable.Location = New System.Drawing.Point(180, 25)
-        Me.TopLable.Name = "TopLable"
-        Me.TopLable.Size = New System.Drawing.Size(828, 34)
-        Me.TopLable.TabIndex = 3
-        Me.TopLable.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.TopLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.TopLabel.Controls.Add(Me.Button1)
+        Me.TopLabel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.TopLabel.Font = New System.Drawing.Font("宋体", 14.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.TopLabel.ForeColor = System.Drawing.Color.Blue
+        Me.TopLabel.Location = New System.Drawing.Point(180, 25)
+        Me.TopLabel.Name = "TopLabel"
+        Me.TopLabel.Size = New System.Drawing.Size(828, 34)
+        Me.TopLabel.TabIndex = 3
+        Me.TopLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Button1
         '
@@ -217,7 +217,7 @@ Partial Class FrmMain
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1008, 730)
-        Me.Controls.Add(Me.TopLable)
+        Me.Controls.Add(Me.TopLabel)
         Me.Controls.Add(Me.TreeView1)
         Me.Controls.Add(Me.ToolStrip1)
         Me.Controls.Add(Me.MenuStrip1)
@@ -230,7 +230,7 @@ Partial Class FrmMain
         Me.MenuStrip1.PerformLayout()
         Me.ToolStrip1.ResumeLayout(False)
         Me.ToolStrip1.PerformLayout()
-        Me.TopLable.ResumeLayout(False)
+        Me.TopLabel.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -258,6 +258,6 @@ Partial Class FrmMain
     Friend WithEvents ToolStripTextBox4 As System.Windows.Forms.ToolStripTextBox
     Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
     Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
-    Friend WithEvents TopLable As System.Windows.Forms.Label
+    Friend WithEvents TopLabel As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
 End Class

@@ -7,10 +7,10 @@ Public Class FrmMain
 
     Private Sub FrmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Frm_MDI = Me
-        SmartGen.Common.TopLable = Me.TopLable
+        SmartGen.Common.TopLabel = Me.TopLabel
         SmartGen.Common.ProgressBar = ToolStripProgressBar1
         Works()
-        SetTittleName(InitValue(0))
+        SetTitleName(InitValue(0))
 
         If InitValue(0) Like "HFW50*" Then
             Dim asm As Reflection.Assembly = Reflection.Assembly.LoadFrom(IO.Path.Combine(Application.StartupPath, "HFW50.dll"))
@@ -129,7 +129,7 @@ Public Class FrmMain
         If coil < 0 Then Exit Sub
         Dim state As Integer = AskNumber(Txt("1 合 / 0 分", "1 on / 0 off"))
         If state < 0 Or state > 1 Then Exit Sub
-        RemoteContorlFlag = state
+        RemoteControlFlag = state
         ComCmd.RemoteControl = coil + 1
     End Sub
 
@@ -200,6 +200,6 @@ Public Class FrmMain
         MnuEnglish.Checked = Not MnuChinese.Checked
         ToolStripLabel4.Text = Txt("配置文件：", "Config File:")
         Button1.Text = Txt("取消", "Cancel")
-        If controller Is Nothing Then TopLable.Text = fr.Text
+        If controller Is Nothing Then TopLabel.Text = fr.Text
     End Sub
 End Class

@@ -37,7 +37,7 @@ Module MainF
                 End If
                 FrmMain.ToolStripProgressBar1.Visible = False
             Case 2 'get info
-                If ReadMoudleInfo() = False Then
+                If ReadModuleInfo() = False Then
                     WorkNum = 0
                     ContrMonitorName = "XXX"
                     Exit Sub
@@ -101,10 +101,10 @@ Module MainF
                 End If
 
                 If OperatePower = 1 Or OperatePower = 2 Or OperatePower = 4 Or OperatePower = 5 Then
-                    If RemoteContorlFlag = 0 Then
+                    If RemoteControlFlag = 0 Then
                         ' RemoteControl holds the coil number plus one so that 0 means nothing
                         ' pending, e.g. 3 drives coil 2. The coil value is 0 or &HFF00 depending
-                        ' on RemoteContorlFlag.
+                        ' on RemoteControlFlag.
                         If ReadWriteData(ModAddr, 5, ComCmd.RemoteControl - 1, 0, 0) = False Then
                             WorkNum = 0
                             Exit Sub
@@ -116,7 +116,7 @@ Module MainF
                         End If
                     End If
                 End If
-                RemoteContorlFlag = 1
+                RemoteControlFlag = 1
                 ComCmd.RemoteControl = 0
             Case 5  'Read Config 
                 If ComCmd.RConfig = False Then Exit Sub

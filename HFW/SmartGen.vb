@@ -27,7 +27,7 @@ Namespace Global.SmartGen
             Dim WriteJZData As Integer
         End Structure
 
-        Public Delegate Sub De_Set_fr_From(ByVal frm As Form)
+        Public Delegate Sub De_Set_fr_Form(ByVal frm As Form)
         Public Delegate Sub De_ChangeTreeview(ByVal name As String)
 
         ' Register layout: config blocks read at 1000, 1100, 1500 and 1600 land at these offsets.
@@ -55,7 +55,7 @@ Namespace Global.SmartGen
         Public Shared ReadValueFlag As Boolean
         Public Shared fr As Form
         Public Shared Frm_MDI As Form
-        Public Shared TopLable As Label
+        Public Shared TopLabel As Label
         Public Shared ProgressBar As ToolStripProgressBar
         Public Shared ComCmd As _ComCmd
         Public Shared WorkNum As Integer
@@ -68,8 +68,8 @@ Namespace Global.SmartGen
         Public Shared InitValue(5) As String
         Public Shared OperatePW(1, 1) As String
         Public Shared OperatePower As Integer
-        Public Shared RemoteContorlFlag As Integer
-        Public Shared RemoteContorlValue As UShort
+        Public Shared RemoteControlFlag As Integer
+        Public Shared RemoteControlValue As UShort
         Public Shared ReadWriteFlag As Boolean
         Public Shared CancelFlag As Integer = 1
         Public Shared ControlTypeFlag As Boolean
@@ -153,11 +153,11 @@ Namespace Global.SmartGen
             MsgBox(text, MsgBoxStyle.Information, HFW.Common.Info(HFW.ParaSet.info_Text.提示))
         End Sub
 
-        Public Shared Sub SetTittleName(ByVal name As String)
+        Public Shared Sub SetTitleName(ByVal name As String)
             Frm_MDI.Text = "HFW - " & name
         End Sub
 
-        Public Shared Sub FromRefresh()
+        Public Shared Sub FormRefresh()
             If fr IsNot Nothing Then fr.Refresh()
         End Sub
     End Class

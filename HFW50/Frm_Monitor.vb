@@ -84,7 +84,7 @@ Public Class Frm_Monitor
     ''' Remote command index + 1 for the cycle's step 5; flag 1 sends &amp;HFF00 to the coil.
     ''' </summary>
     Private Sub Cmd_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        RemoteContorlFlag = 1
+        RemoteControlFlag = 1
         ComCmd.RemoteControl = CType(sender, Button).Tag + 1
     End Sub
 

@@ -46,7 +46,7 @@ Public Class HFW50
             fr = Nothing
         End If
 
-        TopLable.Text = e.Node.Text
+        TopLabel.Text = e.Node.Text
         Dim strName As String = e.Node.Name
         If strName = "模块配置" Then
             fr = New Frm_Delay

@@ -87,11 +87,11 @@ Module WorkMain_HFW50
                             If InitValue(0) <> ContrMonitorName Then
                                 IF_PasswordChange = True
                             End If
-                            SetTittleName(InitValue(0))
+                            SetTitleName(InitValue(0))
                             ProgressBarShow(100)
                             Thread.Sleep(450)
                             ReadValueFlag = True
-                            FromRefresh()
+                            FormRefresh()
                             fr.Enabled = False 'ShowValue
                             fr.Enabled = True 'ShowValue
                             ProgressBarShow(-1)
@@ -146,16 +146,16 @@ Module WorkMain_HFW50
                     If ComCmd.RemoteControl = 0 Then
                         Exit Sub
                     End If
-                    If RemoteContorlFlag = 0 Then
+                    If RemoteControlFlag = 0 Then
                         ' RemoteControl is 1-based. For example, command 3 addresses Addr_Fun_05 +
-                        ' 2. Flag 0 writes 0 to the coil, -1 writes RemoteContorlValue as a
+                        ' 2. Flag 0 writes 0 to the coil, -1 writes RemoteControlValue as a
                         ' register, and any other value writes &HFF00.
                         If ReadWriteData(ModAddr, 5, Mod_Enum_HFW50.Addr_Fun_05 + ComCmd.RemoteControl - 1, 0, 0) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
-                    ElseIf RemoteContorlFlag = -1 Then
-                        If (ReadWriteData(ModAddr, 6, ComCmd.RemoteControl - 1, RemoteContorlValue, 0)) = False Then
+                    ElseIf RemoteControlFlag = -1 Then
+                        If (ReadWriteData(ModAddr, 6, ComCmd.RemoteControl - 1, RemoteControlValue, 0)) = False Then
                             WorkNum = 0
                             Exit Sub
                         End If
@@ -170,7 +170,7 @@ Module WorkMain_HFW50
                     End If
                     ' The flag returns to 1, so a later command sends &HFF00 unless the flag is
                     ' set again.
-                    RemoteContorlFlag = 1
+                    RemoteControlFlag = 1
                     ComCmd.RemoteControl = 0
                 Case 6
                     If ComCmd.WriteJZData = 0 Then
@@ -198,7 +198,7 @@ Module WorkMain_HFW50
         ProgressBarShow(value)
     End Sub
 
-    Public Event Ev_Set_fr_From As De_Set_fr_From
+    Public Event Ev_Set_fr_Form As De_Set_fr_Form
     Public Event Ev_ChangeTreeview As De_ChangeTreeview
 
     Public Function ReadModConfig(Optional ByVal WriteConfigNow As Boolean = False) As Boolean
@@ -238,7 +238,7 @@ Module WorkMain_HFW50
         Return True
     End Function
 
-    Public Function ReadMoudleInfo() As Boolean
+    Public Function ReadModuleInfo() As Boolean
 
     End Function
 

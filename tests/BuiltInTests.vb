@@ -61,7 +61,7 @@ Public Class BuiltInTests
 
     <Fact>
     Public Sub RemoteControlSetsTheCoil()
-        RemoteContorlFlag = 1
+        RemoteControlFlag = 1
         ComCmd.RemoteControl = 3
         Stand.Cycle(Main, Function() ComCmd.RemoteControl = 0, "3003")
         Assert.Single(Stand.Served("write coil 2 value FF00"))

@@ -18,7 +18,7 @@ Public Class CommonTests
         InitValue(2) = port
         ContrMonitorName = ""
         Assert.True(HFW.Common.OpenCom())
-        Assert.True(HFW.Common.ReadMoudleInfo())
+        Assert.True(HFW.Common.ReadModuleInfo())
         Assert.Equal("HFW50-12V", ContrMonitorName)
         Assert.Single(Stand.Served(port & " fun 3 read registers 0 count 14"))
     End Sub
