@@ -17,7 +17,7 @@ Module Initvalue_HFW50
         InitValue_Config_1000(Config_1000.模块地址) = 1
         InitValue_Config_1000(Config_1000.输入口输入类型) = 0
         InitValue_Config_1000(Config_1000.输入口有效类型) = 0
-        InitValue_Config_1000(Config_1000.输出口有效类型) = 0
+        InitValue_Config_1000(Config_1000.输出口输出类型) = 0
         InitValue_Config_1000(Config_1000.输出口有效类型) = 0
 
         ' Built last so that BigConfig receives the array after every default above has been set.
