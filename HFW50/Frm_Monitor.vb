@@ -98,7 +98,7 @@ Public Class Frm_Monitor
             Dim k As Integer = Bits(n)
             Dim w As Integer = RealTimeByteData(k \ 16)
             w = ((w And &HFF) << 8) + (w >> 8)
-            Dim isOn As Boolean = ((w >> (k Mod 16)) And 1) = 1
+            Dim isOn As Boolean = BitState(w, k)
             SetText(ListView2.Items(n), IIf(isOn, "●", "○"), isOn)
         Next
     End Sub
